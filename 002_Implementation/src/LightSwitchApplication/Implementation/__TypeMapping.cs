@@ -1,16 +1,11 @@
 using System;
 using System.ServiceModel.DomainServices.Client;
-using System.ServiceModel.DomainServices.Client.ApplicationServices;
 using System.ComponentModel.DataAnnotations;
 using Microsoft.LightSwitch;
 using Microsoft.LightSwitch.Model;
 using Microsoft.LightSwitch.Client;
 using Microsoft.LightSwitch.Presentation;
-using Microsoft.LightSwitch.Client.Framework.Data;
 using Microsoft.LightSwitch.Framework.Client;
-using Microsoft.LightSwitch.Client.Implementation;
-using Microsoft.LightSwitch.Client.Internal;
-using Microsoft.LightSwitch.Framework.Client.Extensions;
 using Microsoft.LightSwitch.Internal;
 
 namespace LightSwitchApplication.Implementation
