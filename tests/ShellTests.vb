@@ -79,4 +79,38 @@ Public Class ShellTests
         Assert.Contains("RecurrenceRule=" & rule & " | ", Section(output, "ScheduleViewAppts").Single())
     End Sub
 
+    <Fact>
+    Public Sub SchedulerCreatesAnAppointmentWithItsProduct()
+        Dim output = Shell(Products, "run ShowEditableScheduleViewApptsGrid", "new Subject=Demo|Start=2026-12-18 14:00|End=2026-12-18 15:00|Product=Gadget", "save",
+                           "run ShowEditableScheduleViewApptsGrid", "list")
+        Dim shown = Regex.Match(Section(output, "Scheduler").Single(), "^  1\. UniqueId=([0-9a-f-]{36}) \| Subject=Demo \| Start=2026-12-18 14:00 \| End=2026-12-18 15:00 \| .*Product=Gadget \|")
+        Assert.True(shown.Success, output)
+        Assert.Matches("^  1\. Id=1 \| Subject=Demo \| StartTime=2026-12-18 14:00 \| EndTime=2026-12-18 15:00 \| ApptGuid=" & shown.Groups(1).Value & " \| .*Product=Gadget$",
+                       Section(output, "ScheduleViewAppts").Single())
+    End Sub
+
+    <Fact>
+    Public Sub SchedulerRefusesAnAppointmentWithoutProduct()
+        Dim output = Shell(Products, Appointments, "run ShowEditableScheduleViewApptsGrid", "edit 1 Subject=Kept", "new Subject=Orphan|Start=2026-12-18 14:00|End=2026-12-18 15:00",
+                           "save", "run ShowEditableScheduleViewApptsGrid", "list")
+        Assert.Contains(vbLf & "refused: Product cannot be null!" & vbLf, output)
+        Assert.Equal(2, Section(output, "Scheduler").Length)
+        Assert.Equal(2, Section(output, "ScheduleViewAppts").Length)
+    End Sub
+
+    <Fact>
+    Public Sub SchedulerEditsAnAppointment()
+        Dim output = Shell(Products, Appointments, "run ShowEditableScheduleViewApptsGrid", "edit 1 Subject=Retro|Product=Gadget", "save", "run ShowEditableScheduleViewApptsGrid", "list")
+        Assert.StartsWith("  1. UniqueId=g1 | Subject=Retro | ", Section(output, "Scheduler")(0))
+        Assert.Contains(" | Product=Gadget | ", Section(output, "Scheduler")(0))
+        Assert.Matches("^  1\. Id=1 \| Subject=Retro \| .* \| ApptGuid=g1 \| .*Product=Gadget$", Section(output, "ScheduleViewAppts")(0))
+    End Sub
+
+    <Fact>
+    Public Sub SchedulerDeletesAnAppointment()
+        Dim output = Shell(Products, Appointments, "run ShowEditableScheduleViewApptsGrid", "remove 1", "save", "run ShowEditableScheduleViewApptsGrid", "list")
+        Assert.StartsWith("  1. UniqueId=g2 | Subject=Lunch | ", Section(output, "Scheduler").Single())
+        Assert.StartsWith("  1. Id=2 | Subject=Lunch | ", Section(output, "ScheduleViewAppts").Single())
+    End Sub
+
 End Class
