@@ -219,14 +219,13 @@ namespace System.ServiceModel.DomainServices.Client
 
         public int Id { get; }
 
-        public Entity Entity { get; set; }
+        public Entity Entity { get; }
 
         public EntityOperationType Operation { get; }
     }
 
     public sealed class DomainServiceFault
     {
-        public string ErrorMessage { get; set; }
     }
 
     // The client side of a domain service: runs a named query and submits a change set.

@@ -254,8 +254,6 @@ namespace Microsoft.LightSwitch.Details.Framework.Base
             _entry = entry;
         }
 
-        public string Name => _entry.Name;
-
         public void Execute() => _entry.CreateExecutableObject(_details).Execute();
 
         public sealed class Data

@@ -5,7 +5,6 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
-using System.ComponentModel.Composition.Hosting;
 using System.Linq;
 using System.ServiceModel.DomainServices.Client;
 using Microsoft.LightSwitch.Framework.Client;
