@@ -191,7 +191,7 @@ namespace Shell
         private static object ByName(IEnumerable<object> items, PropertyInfo name, string value) =>
             items.FirstOrDefault(i => Equals(name.GetValue(i)?.ToString(), value)) ?? throw new InvalidOperationException("Nothing named " + value + ".");
 
-        // The dialog's fields: the appointment's own, and any other through the dialog's combo box.
+        // The dialog's fields: the appointment's own, and any other through the dialog's combo box; an empty value clears a field.
         private static void FillDialog(RadScheduleView view, EditAppointmentDialog dialog, string fields)
         {
             IAppointment appointment = dialog.Appointment;
@@ -204,7 +204,8 @@ namespace Shell
                     continue;
                 }
                 PropertyInfo property = Property(appointment, field.Key);
-                object value = property.PropertyType == typeof(ICategory) ? ByName(view.CategoriesSource.Cast<object>(), typeof(ICategory).GetProperty("CategoryName"), field.Value)
+                object value = field.Value == "" ? Parse(field.Value, property.PropertyType)
+                    : property.PropertyType == typeof(ICategory) ? ByName(view.CategoriesSource.Cast<object>(), typeof(ICategory).GetProperty("CategoryName"), field.Value)
                     : property.PropertyType == typeof(ITimeMarker) ? ByName(view.TimeMarkersSource.Cast<object>(), typeof(ITimeMarker).GetProperty("TimeMarkerName"), field.Value)
                     : property.PropertyType == typeof(RecurrenceRule) ? RecurrenceRuleOf(field.Value)
                     : Parse(field.Value, property.PropertyType);
