@@ -100,10 +100,12 @@ Public Class ShellTests
 
     <Fact>
     Public Sub SchedulerEditsAnAppointment()
-        Dim output = Shell(Products, Appointments, "run ShowEditableScheduleViewApptsGrid", "edit 1 Subject=Retro|Product=Gadget", "save", "run ShowEditableScheduleViewApptsGrid", "list")
+        Dim output = Shell(Products, Appointments, "run ShowEditableScheduleViewApptsGrid", "edit 1 Subject=Retro|Product=Gadget|Importance=Low|Category=|TimeMarker=|RecurrenceRule=",
+                           "save", "run ShowEditableScheduleViewApptsGrid", "list")
         Assert.StartsWith("  1. UniqueId=g1 | Subject=Retro | ", Section(output, "Scheduler")(0))
         Assert.Contains(" | Product=Gadget | ", Section(output, "Scheduler")(0))
-        Assert.Matches("^  1\. Id=1 \| Subject=Retro \| .* \| ApptGuid=g1 \| .*Product=Gadget$", Section(output, "ScheduleViewAppts")(0))
+        Assert.Equal("  1. Id=1 | Subject=Retro | StartTime=2026-12-16 09:00 | EndTime=2026-12-16 10:00 | ApptGuid=g1 | Category= | Importance=Low | IsAllDay=False | Location=Room 1 | " &
+                     "RecurrenceRule= | TimeMarker= | URL=http://example.org | Description=Weekly | Product=Gadget", Section(output, "ScheduleViewAppts")(0))
     End Sub
 
     <Fact>

@@ -129,15 +129,22 @@ Partial Public Class RadScheduleViewControl : Inherits UserControl
         sva.Location = appt.Location
         sva.URL = appt.Url
         sva.Product = appt.Product
-        ' A Nothing category, time marker or recurrence leaves the stored value as it was.
+        sva.Importance = appt.Importance.ToString()
+        ' A Nothing category, time marker or recurrence clears the stored value.
         If Not appt.Category Is Nothing Then
             sva.Category = appt.Category.CategoryName
+        Else
+            sva.Category = Nothing
         End If
         If Not appt.TimeMarker Is Nothing Then
             sva.TimeMarker = appt.TimeMarker.TimeMarkerName
+        Else
+            sva.TimeMarker = Nothing
         End If
         If Not appt.RecurrenceRule Is Nothing Then
             sva.RecurrenceRule = RecurrencePatternHelper.RecurrencePatternToString(appt.RecurrenceRule.Pattern)
+        Else
+            sva.RecurrenceRule = Nothing
         End If
 
     End Sub
