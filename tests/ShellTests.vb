@@ -12,7 +12,7 @@ Public Class ShellTests
     Private Const Appointments As String = "run ShowEditableScheduleViewApptsGrid1" & vbLf &
         "add ScheduleViewAppts Subject=Review|StartTime=2026-12-16 09:00|EndTime=2026-12-16 10:00|ApptGuid=g1|Category=Work|Importance=High|IsAllDay=false|" &
         "Location=Room 1|RecurrenceRule=FREQ=WEEKLY;BYDAY=MO,WE|TimeMarker=Busy|URL=http://example.org|Description=Weekly|Product=Widget" & vbLf &
-        "add ScheduleViewAppts Subject=Lunch|StartTime=2026-12-17 12:00|EndTime=2026-12-17 13:00|ApptGuid=g2|IsAllDay=false|Product=Gadget" & vbLf & "save"
+        "add ScheduleViewAppts Subject=Lunch|StartTime=2026-12-17 12:00|EndTime=2026-12-17 13:00|ApptGuid=g2|Product=Gadget" & vbLf & "save"
 
     ' Runs the shell on the commands, then quit, and returns what it printed.
     Private Shared Function Shell(ParamArray commands() As String) As String
@@ -45,7 +45,7 @@ Public Class ShellTests
     Public Sub AppointmentsGridStoresEveryFieldAndTheProduct()
         Dim output = Shell(Products, Appointments, "run ShowEditableScheduleViewApptsGrid1", "list")
         Assert.Equal({"  1. Id=1 | Subject=Review | StartTime=2026-12-16 09:00 | EndTime=2026-12-16 10:00 | ApptGuid=g1 | Category=Work | Importance=High | IsAllDay=False | Location=Room 1 | RecurrenceRule=FREQ=WEEKLY;BYDAY=MO,WE | TimeMarker=Busy | URL=http://example.org | Description=Weekly | Product=Widget",
-                      "  2. Id=2 | Subject=Lunch | StartTime=2026-12-17 12:00 | EndTime=2026-12-17 13:00 | ApptGuid=g2 | Category= | Importance= | IsAllDay=False | Location= | RecurrenceRule= | TimeMarker= | URL= | Description= | Product=Gadget"},
+                      "  2. Id=2 | Subject=Lunch | StartTime=2026-12-17 12:00 | EndTime=2026-12-17 13:00 | ApptGuid=g2 | Category= | Importance= | IsAllDay= | Location= | RecurrenceRule= | TimeMarker= | URL= | Description= | Product=Gadget"},
                      Section(output, "ScheduleViewAppts"))
     End Sub
 

@@ -91,7 +91,7 @@ Partial Public Class RadScheduleViewControl : Inherits UserControl
         appt.Start = sva.StartTime
         appt.End = sva.EndTime
         appt.Body = sva.Description
-        appt.IsAllDayEvent = sva.IsAllDay
+        appt.IsAllDayEvent = sva.IsAllDay.GetValueOrDefault()
         appt.Location = sva.Location
         appt.Url = sva.URL
         appt.Product = sva.Product
