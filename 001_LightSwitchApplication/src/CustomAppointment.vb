@@ -15,7 +15,7 @@ Public Class CustomAppointment
         End Get
         Set(ByVal value As Product)
             Dim storage As CustomAppointment = Me.Storage(Of CustomAppointment)()
-            If Not Object.ReferenceEquals(_product, value) Then
+            If Not Object.ReferenceEquals(storage._product, value) Then
                 storage._product = value
                 Me.OnPropertyChanged(Function() Me.Product)
             End If
