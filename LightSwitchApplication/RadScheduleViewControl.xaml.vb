@@ -47,8 +47,7 @@ Partial Public Class RadScheduleViewControl : Inherits UserControl
         ' Screen data is read on the screen's own dispatcher, so _Products fills only after this
         ' has run, and a product combo loaded before that gets no items.
         thisScreen.Details.Dispatcher.BeginInvoke(Sub()
-                                                      Dim tmpProducts = (TryCast(thisScreen, EditableScheduleViewApptsGrid).Products).ToList()
-                                                      Me._Products.AddRange(tmpProducts)
+                                                      Me._Products.AddRange(TryCast(thisScreen, EditableScheduleViewApptsGrid).Products)
                                                   End Sub)
 
     End Sub
